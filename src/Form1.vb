@@ -55,6 +55,11 @@ Public Class Form1
         End If
     End Sub
 
+    Private Sub DriveListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        CurrentRenameSettings.Drive = DriveListBox1.Drive
+        DirListBox1.Path = DriveListBox1.Drive
+    End Sub
+
     Private Sub DirListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DirListBox1.SelectedIndexChanged
         CurrentRenameSettings.Path = DirListBox1.Path
     End Sub
@@ -98,7 +103,7 @@ Public Class Form1
             CheckBox7.Checked = False
             CheckBox1.Checked = False
             ' Set while still enabled so ComboBox2's handler stores ChangeCase.
-            ComboBox2.SelectedIndex = 4
+            ComboBox2.SelectedIndex = 5
             CheckBox5.Enabled = False
             CheckBox3.Enabled = False
             CheckBox4.Enabled = False

@@ -26,7 +26,7 @@ Module Module1
         Public RemoveFunnyChars As Boolean
         Public GoodCharSet As CharSet
         ''' <summary>
-        ''' A 0 to 4 index into the modes of ChangeCase.
+        ''' A 0 to 4 index into the modes of ChangeCase; 5, "No Change", leaves the case alone.
         ''' </summary>
         Public ChangeCase As Integer
         Public IfLongRemoveSpaces As Boolean
@@ -415,7 +415,7 @@ Module Module1
             NewForm.CheckBox3.Checked = .EndBracket
             NewForm.CheckBox4.Checked = .EndBrace
             NewForm.CheckBox2.Checked = .EndParentheses
-            NewForm.CheckBox10.Checked = .EndParentheses
+            NewForm.CheckBox10.Checked = .EndNumbers
             NewForm.CheckBox9.Checked = .RemoveDoubleUnderscore
             NewForm.CheckBox7.Checked = .RemoveDoubleSpace
             NewForm.ComboBox2.SelectedIndex = .ChangeCase

@@ -295,6 +295,57 @@ Module Module1
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Renames one entry of DirectoryPath by the rules and returns its current name. It must not
+    ''' call Dir, because RenameFiles relies on Dir's single enumeration.
+    ''' </summary>
+    Private Function RenameFile(ByVal FileName As String, ByVal DirectoryPath As String) As String
+        Dim s As String
+        RenameFile = FileName
+        With CurrentRenameSettings
+            ' AffectedFiles is the ComboBox1 index: 0 no files, 1 all, 2 too long.
+            If .AffectedFiles = 0 Then Exit Function
+            If .AffectedFiles = 2 And Len(FileName) <= .MaxLengthOfFileName Then Exit Function
+            EndStuff = New EndItemsContainer
+            EndHolding = False
+            s = GetExtension(FileName)
+            If .ChangeBracket Then s = ChangeBracket(s)
+            If .ChangeUnderscore Then s = ChangeUnderscore(s)
+            If .RemoveDoubleUnderscore Then s = RemoveDoubleUnderscore(s)
+            If .RemoveDoubleSpace Then s = RemoveDoubleSpace(s)
+            If .EndParentheses Or .EndBracket Or .EndBrace Then s = KeepEndItems(s)
+            If .EndNumbers Then s = KeepEndNumbers(s)
+            If .RemoveFunnyChars Then
+                s = RemoveFunnyChars(s, True)
+                EndStuff.RemoveFunnyEnds()
+            End If
+            s = ChangeCase(s, .ChangeCase)
+            If (.MaxLengthOfFileName <> 0) And (Len(s) + EndStuff.TotalLength > .MaxLengthOfFileName) Then
+                If .IfLongRemoveSpaces Then s = RemoveSpaces(s)
+                If Len(s) + EndStuff.TotalLength > .MaxLengthOfFileName Then
+                    ' Ends that leave no room go back into the name first and are cut with it.
+                    If EndStuff.TotalLength > .MaxLengthOfFileName Then
+                        s = ApplyEnds(s)
+                        EndStuff.Items.Clear()
+                        EndStuff.NItems.Clear()
+                        EndHolding = False
+                        If Len(EndStuff.Extension) > .MaxLengthOfFileName Then
+                            s = SetExtension(s)
+                            EndStuff.Extension = ""
+                        End If
+                    End If
+                    s = CutString(s)
+                End If
+            End If
+        End With
+        If EndHolding Then s = ApplyEnds(s)
+        s = SetExtension(s)
+        If s <> FileName Then
+            Rename(DirectoryPath & FileName, DirectoryPath & s)
+            RenameFile = s
+        End If
+    End Function
+
     Private Function RemoveSpaces(ByVal s As String) As String
         Dim TmpCharSet As CharSet
 
@@ -750,7 +801,6 @@ Module Module1
                 EndStuff.NItem(J).Start = EndStuff.NItem(J).Start - 1
             End If
         Next J
-        NewIndex = Index
         For J = 0 To EndStuff.Items.Count - 1
             If NewIndex >= EndStuff.Item(J).Start Then
                 NewIndex = NewIndex + EndStuff.Item(J).Length

@@ -65,9 +65,9 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
-        ' An empty box would make CDbl throw, so the previous length is kept until a digit is
-        ' typed.
-        If TextBox1.Text = "" Then
+        ' An empty box, or pasted text with other characters than digits, could make CDbl or CInt
+        ' throw, so the previous length is kept until the box holds only digits.
+        If TextBox1.Text = "" Or TextBox1.Text Like "*[!0-9]*" Then
             Exit Sub
         End If
         With CurrentRenameSettings

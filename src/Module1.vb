@@ -60,7 +60,7 @@ Module Module1
                 Return CType(List.Item(Index), EndItem)
             End Get
             Set(ByVal Value As EndItem)
-                Item(Index) = Value
+                List.Item(Index) = Value
             End Set
         End Property
 

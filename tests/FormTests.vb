@@ -66,6 +66,9 @@ Public Class FormTests
         Assert.Contains("Files that are too long", NewForm.ComboBox1.Items.Cast(Of String))
         Assert.True(NewForm.CheckBox8.Enabled)
         Assert.Equal(30, CurrentRenameSettings.MaxLengthOfFileName)
+
+        NewForm.TextBox1.Paste("abc")
+        Assert.Equal(30, CurrentRenameSettings.MaxLengthOfFileName)
     End Sub
 
     <Fact>

@@ -90,7 +90,6 @@ Public Class Form1
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
-        Dim ItemChecked As Boolean = True
         ' Index 0 ("No Files") clears every rule before disabling it, so each CheckedChanged
         ' handler also clears its setting.
         If ComboBox1.SelectedIndex = 0 Then
@@ -126,11 +125,11 @@ Public Class Form1
             ComboBox2.Enabled = True
             ' After everything is re-enabled, this applies the same lockouts as the CheckBox5 and
             ' CheckBox6 handlers.
-            If (CheckBox5.Checked = ItemChecked) Then
+            If CheckBox5.Checked = True Then
                 CheckBox3.Enabled = False
                 CheckBox4.Enabled = False
             End If
-            If (CheckBox6.Checked = ItemChecked) Then
+            If CheckBox6.Checked = True Then
                 CheckBox9.Enabled = False
             End If
         End If

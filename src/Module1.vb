@@ -46,7 +46,7 @@ Module Module1
             If Len(temp2) > 0 Then
                 temp = temp2
                 temp2 = Val(temp2)
-                IsNumber = CBool(temp = temp2)
+                IsNumber = (temp = temp2)
             Else
                 IsNumber = False
             End If
@@ -65,8 +65,7 @@ Module Module1
         End Property
 
         Public Sub Add(ByVal Item As EndItem)
-            Dim Index As Integer
-            Index = List.Add(Item)
+            List.Add(Item)
         End Sub
 
     End Class
@@ -257,9 +256,6 @@ Module Module1
     End Sub
 
     Public Sub SaveOffCharSet()
-        Dim tmp As CharSet
-        tmp = New CharSet
-        OldCharSet = tmp
         OldCharSet = CurrentRenameSettings.GoodCharSet
     End Sub
 
@@ -561,7 +557,7 @@ Module Module1
     ''' </summary>
     Private Function KeepEndNumbers(ByVal s As String) As String
         Dim TempOpen, TempOpen2, TempTotal, FirstBracket As String
-        Dim InBracket, TwoBrackets, ExitLoop As Boolean
+        Dim TwoBrackets, ExitLoop As Boolean
         Dim SpaceCheck, NextStart, EndPos, StartPos, NextSpace As Integer
         Dim NewItem As EndItem
         Dim FoundFirst As Boolean
@@ -570,7 +566,6 @@ Module Module1
         EndPos = NextStart
         ExitLoop = True
         TwoBrackets = False
-        InBracket = False
         FoundFirst = True
 
         Do While ExitLoop
@@ -587,7 +582,6 @@ Module Module1
 
             If NextSpace > 0 Then
                 NextStart = NextSpace
-                InBracket = True
                 If TwoBrackets Then
                     TempOpen = " "
                     TwoBrackets = False
@@ -611,7 +605,6 @@ Module Module1
                     SpaceCheck = Len(s) + 1 - (Len(TempOpen2) - 1)
                 End If
                 If SpaceCheck > 0 Then
-                    InBracket = False
                     ExitLoop = True
                     EndPos = SpaceCheck + (Len(TempOpen2) - 1)
                 End If
@@ -741,7 +734,6 @@ Module Module1
             ElseIf Capitalizing Then
                 If FirstChar >= 97 And FirstChar <= 122 Then
                     s2 = UCase(s2)
-                    FirstChar = Asc(s2)
                     Capitalizing = False
                 End If
             End If
@@ -773,7 +765,7 @@ Module Module1
             End If
             ' With IgnoreCase set, the character is upper-cased before the lookup, so letters in
             ' the list must be upper-case to match either case.
-            InChars = CBool(InStr(TmpCharSet, TmpChar2) > 0)
+            InChars = (InStr(TmpCharSet, TmpChar2) > 0)
             ' In include mode a character is kept when it is listed; in exclude mode it is kept
             ' when it is not listed.
             If InChars = CurrentRenameSettings.GoodCharSet.OnlyInclude Then

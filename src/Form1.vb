@@ -80,7 +80,7 @@ Public Class Form1
                 ComboBox1.Items.Remove(AffectedFilesByLengthHolder)
                 CheckBox8.Checked = False
                 CheckBox8.Enabled = False
-            ElseIf (.MaxLengthOfFileName = 0) And CDbl(TextBox1.Text) <> 0 Or (.MaxLengthOfFileName = 42) And Not (CheckBox8.Enabled) Then
+            ElseIf (.MaxLengthOfFileName = 0) And CDbl(TextBox1.Text) <> 0 Or (.MaxLengthOfFileName = MaxFileLength) And Not (CheckBox8.Enabled) Then
                 ComboBox1.Items.Add(AffectedFilesByLengthHolder)
                 CheckBox8.Enabled = True
             End If

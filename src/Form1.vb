@@ -24,8 +24,8 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim WaitCursor As System.Windows.Forms.Cursor
-        WaitCursor = NewForm.Cursor
+        Dim OldCursor As System.Windows.Forms.Cursor
+        OldCursor = NewForm.Cursor
         NewForm.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ' Saved before NewCharSetForm.CheckBox1 is changed, and RestoreCharSet runs only after all
         ' passes.
@@ -38,7 +38,7 @@ Public Class Form1
         Next
         RestoreCharSet()
         NewForm.CheckBox1.Checked = True
-        NewForm.Cursor = WaitCursor
+        NewForm.Cursor = OldCursor
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click

@@ -556,61 +556,61 @@ Module Module1
     ''' PAL" stores " 2" at 5 and " (v1.0)" at 7, and returns "Halo PAL".
     ''' </summary>
     Private Function KeepEndNumbers(ByVal s As String) As String
-        Dim TempOpen, TempOpen2, TempTotal, FirstBracket As String
-        Dim TwoBrackets, ExitLoop As Boolean
+        Dim TempOpen, TempClose, TempTotal, FirstBracket As String
+        Dim IgnoreBracket, KeepScanning As Boolean
         Dim SpaceCheck, NextStart, EndPos, StartPos, NextSpace As Integer
         Dim NewItem As EndItem
-        Dim FoundFirst As Boolean
+        Dim FirstWord As Boolean
         EndHolding = True
 
         EndPos = NextStart
-        ExitLoop = True
-        TwoBrackets = False
-        FoundFirst = True
+        KeepScanning = True
+        IgnoreBracket = False
+        FirstWord = True
 
-        Do While ExitLoop
-            ExitLoop = False
+        Do While KeepScanning
+            KeepScanning = False
 
             ' The first pass checks the first word from position 1, with no leading space.
-            If FoundFirst Then
+            If FirstWord Then
                 NextSpace = 1
-                FoundFirst = False
-                TwoBrackets = True
+                FirstWord = False
+                IgnoreBracket = True
             Else
                 NextSpace = InStr(NextStart, s, " ")
             End If
 
             If NextSpace > 0 Then
                 NextStart = NextSpace
-                If TwoBrackets Then
+                If IgnoreBracket Then
                     TempOpen = " "
-                    TwoBrackets = False
+                    IgnoreBracket = False
                 Else
                     TempOpen = Mid(s, NextStart + 1, 1)
                 End If
-                TempOpen2 = " "
-                If TempOpen = "(" Then TempOpen2 = ") "
+                TempClose = " "
+                If TempOpen = "(" Then TempClose = ") "
                 If Not CurrentRenameSettings.ChangeBracket Then
                     Select Case TempOpen
                         Case "["
-                            TempOpen2 = "] "
+                            TempClose = "] "
                         Case "{"
-                            TempOpen2 = "} "
+                            TempClose = "} "
                     End Select
                 End If
 
-                SpaceCheck = InStr(NextStart + 1, s, TempOpen2)
+                SpaceCheck = InStr(NextStart + 1, s, TempClose)
                 ' No closing match means the unit runs to the end of the name.
                 If SpaceCheck = 0 Then
-                    SpaceCheck = Len(s) + 1 - (Len(TempOpen2) - 1)
+                    SpaceCheck = Len(s) + 1 - (Len(TempClose) - 1)
                 End If
                 If SpaceCheck > 0 Then
-                    ExitLoop = True
-                    EndPos = SpaceCheck + (Len(TempOpen2) - 1)
+                    KeepScanning = True
+                    EndPos = SpaceCheck + (Len(TempClose) - 1)
                 End If
             End If
 
-            If ExitLoop Then
+            If KeepScanning Then
                 NewItem = New EndItem
                 NewItem.Start = NextStart
                 NewItem.Length = EndPos - NextStart
@@ -620,10 +620,10 @@ Module Module1
                 ' remains.
                 If NewItem.IsNumber And (NewItem.Text <> s) Then
                     EndStuff.NItems.Add(NewItem)
-                ElseIf (FirstBracket <> TempOpen) And (NewItem.Text <> s) AndAlso Len(TempOpen2) > 1 Then
-                    TwoBrackets = True
+                ElseIf (FirstBracket <> TempOpen) And (NewItem.Text <> s) AndAlso Len(TempClose) > 1 Then
+                    IgnoreBracket = True
                     NextStart = NewItem.Start
-                    ExitLoop = True
+                    KeepScanning = True
                 End If
             End If
         Loop
@@ -723,16 +723,16 @@ Module Module1
     Public Function InitCaps(ByVal s As String) As String
         Dim Capitalizing As Boolean
         Dim s2 As String
-        Dim FirstChar, K As Integer
+        Dim CharCode, K As Integer
         Capitalizing = False
         For K = 1 To Len(s)
             s2 = LCase(Mid(s, K, 1))
-            FirstChar = Asc(s2)
+            CharCode = Asc(s2)
             If K = 1 And s2 <> " " Then Capitalizing = True
             If s2 = " " Then
                 Capitalizing = True
             ElseIf Capitalizing Then
-                If FirstChar >= 97 And FirstChar <= 122 Then
+                If CharCode >= 97 And CharCode <= 122 Then
                     s2 = UCase(s2)
                     Capitalizing = False
                 End If
